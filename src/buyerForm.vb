@@ -1,0 +1,3 @@
+Public Class buyerForm
+
+End Class
