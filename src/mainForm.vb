@@ -411,7 +411,7 @@ Public Class mainForm
         diskFreeSpace = 0
 
         ' added code for the progress---------2
-        Dim totalFreeSpace As Integer
+        Dim totalFreeSpace As Long
         totalFreeSpace = 0
         totalFreeSpace = driveLabel.TotalSize - driveLabel.TotalFreeSpace
 
