@@ -102,6 +102,9 @@ Public Class mainForm
             descriptionText.Text = ""
         End If
 
+        Dim selectedDrive As String
+        selectedDrive = driveCombo.SelectedItem
+        usbDrive = selectedDrive.Substring(0, 3)
         Dim driveLabels As String
         driveLabels = usbDrive
 
@@ -139,9 +142,6 @@ Public Class mainForm
             disableForm()
         End If
         createB.Text = "Stop"
-        Dim selectedDrive As String
-        selectedDrive = driveCombo.SelectedItem
-        usbDrive = selectedDrive.Substring(0, 3)
         selectedDrive = selectedDrive.Substring(0, 2)
 
         ' set REVIVE format

@@ -163,6 +163,8 @@ Public Class MainFormTests
     <Fact>
     Sub StopClickEndsTheDownload()
         Prepare("Lightfree-win")
+        form.driveCombo.Items.Add(drive & " (1M)")
+        form.driveCombo.SelectedIndex = 0
         form.createB.Text = "Stop"
         Dim stopper As New Timer With {.Interval = 1}
         AddHandler stopper.Tick, Sub()
