@@ -80,6 +80,7 @@ Public Class mainForm
 
                 '   get http response
                 response = request.GetResponse()
+                response.Close()
             Catch ex As Exception
                 MsgBox("Internet is not available. chekc your line.")
                 Exit Sub

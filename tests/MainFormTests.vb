@@ -115,6 +115,11 @@ Public Class MainFormTests
         File.WriteAllText(served & "/CreatorImage/Windows/Freeware/index.txt", "index")
         form.createB.PerformClick()
         Assert.Equal({"USB drive is not found. Please insert USB.", "Internet is not available. chekc your line.", "Check USB drive."}, messages)
+        ' the checks leave no connection held: the download still gets its files
+        form.createB.PerformClick()
+        Prepare("Lightfree-win")
+        Run("downloadFile")
+        Assert.Empty(messages)
     End Sub
 
     <Fact>
