@@ -512,6 +512,10 @@ Public Class mainForm
                 End Try
             Catch
                 Thread.Sleep(100)
+                MsgBox("Downloading is disrupted. Please, trye again.")
+                createB.Text = "Create REVIVE"
+                stopWatch = "download"
+                Exit Sub
             End Try
         Next
         Try

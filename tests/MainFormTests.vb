@@ -15,15 +15,20 @@ Public Class MainFormTests
     ReadOnly form As New mainForm
 
     Shared Sub New()
-        Dim product As String = served & "/CreatorImage/Windows/Freeware/"
-        Directory.CreateDirectory(product & "Light/Win/LiveOS")
-        Directory.CreateDirectory(product & "Light/Win/syslinux")
-        Directory.CreateDirectory(product & "Portablemini/Win/SelviRex/Win")
         Call New Random(1).NextBytes(squashfs)
-        File.WriteAllBytes(product & "Light/Win/LiveOS/squashfs.img", squashfs)
-        File.WriteAllText(product & "Light/Win/syslinux/syslinux.cfg", "label linux0" & vbLf & cfgLine & vbLf)
-        File.WriteAllText(product & "Light/Win/GPL", "GPL")
-        File.WriteAllText(product & "Portablemini/Win/SelviRex/Win/dir.php.bin", "<?php ?>")
+        For Each product As String In {"Light/Win/", "Portablemini/Win/"}
+            For Each name As String In ("LiveOS/overlay-LAB-UID LiveOS/osmin.img LiveOS/livecd-iso-to-disk syslinux/auth.its syslinux/initrd0.img syslinux/isolinux.bin " &
+                                        "syslinux/memtest syslinux/vmlinuz0 syslinux/boot.cat syslinux/ldlinux.sys syslinux/splash.jpg GPL").Split(" "c)
+                Serve(product & name, name)
+            Next
+            Serve(product & "LiveOS/squashfs.img", squashfs)
+            Serve(product & "syslinux/syslinux.cfg", "label linux0" & vbLf & cfgLine & vbLf)
+        Next
+        For Each name As String In ("Win/auto.inf Win/fdisk.inf Win/fdisk_boot.inf Win/fdisk_boot_logical.inf Win/dir.php.bin Win/file.php.bin Win/listC_win Win/listX_win Win/regul2.php.bin " &
+                                    "Win/regul3.php.bin Win/regul.php.bin Win/replace.php.bin Lin/dir.php.bin Lin/file.php.bin Lin/listC_Lin Lin/listX_Lin Lin/regul2.php.bin " &
+                                    "Lin/regul3.php.bin Lin/regul.php.bin Lin/replace.php.bin").Split(" "c)
+            Serve("Portablemini/Win/SelviRex/" & name, name)
+        Next
 
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         probe.Start()
@@ -33,6 +38,13 @@ Public Class MainFormTests
         server.IsBackground = True
         server.Start()
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & port)
+    End Sub
+
+    Private Shared Sub Serve(ByVal name As String, ByVal content As Object)
+        Dim file As String = served & "/CreatorImage/Windows/Freeware/" & name
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        If TypeOf content Is String Then content = Text.Encoding.ASCII.GetBytes(content)
+        IO.File.WriteAllBytes(file, content)
     End Sub
 
     Sub New()
@@ -153,8 +165,16 @@ Public Class MainFormTests
     Sub PortableminiCopiesPhpBinFilesToPhp()
         Prepare("Portableminifree-win")
         Run("downloadFile")
-        Assert.Equal("<?php ?>", File.ReadAllText(drive & "SelviRex/Win/dir.php.bin"))
-        Assert.Equal("<?php ?>", File.ReadAllText(drive & "SelviRex/Win/dir.php"))
+        Assert.Equal("Win/dir.php.bin", File.ReadAllText(drive & "SelviRex/Win/dir.php.bin"))
+        Assert.Equal("Win/dir.php.bin", File.ReadAllText(drive & "SelviRex/Win/dir.php"))
+    End Sub
+
+    <Fact>
+    Sub DownloadStopsWhenAFileCantBeHad()
+        Prepare("Lightfree-lin")
+        Run("downloadFile")
+        Assert.Equal({"Downloading is disrupted. Please, trye again."}, messages)
+        Assert.Equal("download", Member("stopWatch").GetValue(form))
     End Sub
 
     <Fact>
