@@ -196,6 +196,12 @@ Public Class mainForm
             descriptionText.AppendText("3. Final process in progress." + vbCrLf)
 
             execSyslinux()
+            If stopWatch = "syslinux" Then
+                stopWatch = ""
+                descriptionText.AppendText("Process is disrupted." + vbCrLf)
+                enableForm()
+                Exit Sub
+            End If
             progressRateL.Text = CType(100, String) + "%"
             Try
                 ProgressBar1.Value = 300
@@ -640,9 +646,11 @@ Public Class mainForm
             Dim curDir As Object
             curDir = My.Application.Info.DirectoryPath
             Dim operationCompleted As Integer
-            operationCompleted = Shell(curDir & "/Tools/syslinux.exe -maf -d " & usbDrive & "syslinux " & usbDrive.Substring(0, 2), vbMinimizedFocus)
+            operationCompleted = Shell("""" & curDir & "/Tools/syslinux.exe"" -maf -d " & usbDrive & "syslinux " & usbDrive.Substring(0, 2), vbMinimizedFocus, True)
             Thread.Sleep(1000)
         Catch ex As Exception
+            MsgBox("REVIVE can't be inititalized. Please, try again.")
+            stopWatch = "syslinux"
         Finally
             'write a log
             info = Nothing

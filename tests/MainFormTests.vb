@@ -153,10 +153,6 @@ Public Class MainFormTests
         Dim record As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Tools/syslinux.log")
         File.Delete(record)
         Run("execSyslinux")
-        For wait As Integer = 1 To 100
-            If File.Exists(record) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
         Assert.Equal("-maf -d " & drive & "syslinux " & drive.Substring(0, 2), File.ReadAllText(record))
         Assert.Empty(messages)
     End Sub
@@ -178,9 +174,21 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Sub ChangeSyslinuxWithoutCfgSaysItCantInitialize()
+    Sub SyslinuxStepsSaySoWhenTheyFail()
         Prepare("Lightfree-win")
         Run("changeSyslinux")
+        Assert.Equal({"REVIVE can't be inititalized. Please, try again."}, messages)
+        Assert.Equal("syslinux", Member("stopWatch").GetValue(form))
+
+        Prepare("Lightfree-win")
+        Member("stopWatch").SetValue(form, "")
+        Dim tool As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Tools/syslinux.exe")
+        File.Move(tool, tool & ".away")
+        Try
+            Run("execSyslinux")
+        Finally
+            File.Move(tool & ".away", tool)
+        End Try
         Assert.Equal({"REVIVE can't be inititalized. Please, try again."}, messages)
         Assert.Equal("syslinux", Member("stopWatch").GetValue(form))
     End Sub
