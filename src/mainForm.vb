@@ -502,6 +502,7 @@ Public Class mainForm
 
                 Catch ex As Exception
                     MsgBox(ex.ToString)
+                    storage.Close()
                     If stopWatch <> "Stop" Then
                         ' stopWatch disrupted at mainForm 'Stop'
                         ' when this if statement is active, process for close thread.
@@ -536,7 +537,7 @@ Public Class mainForm
             ' change point.
             IO.File.Copy(curDir & "/Tools/vesamenu.c32", usbDrive + "syslinux/vesamenu.c32")
             ' make log folder at last.
-            IO.File.Create(usbDrive + "syslinux/Log/a.txt")
+            IO.File.Create(usbDrive + "syslinux/Log/a.txt").Close()
         Catch ex As Exception
         End Try
     End Sub
@@ -546,7 +547,7 @@ Public Class mainForm
         br = New IO.BinaryReader(receiveStream)
         file = New IO.FileInfo(fileLocal)
         If file.Exists Then file.Delete()
-        Dim usbLeft As Integer = driveLabel.TotalSize - driveLabel.TotalFreeSpace
+        Dim usbLeft As Long = driveLabel.TotalSize - driveLabel.TotalFreeSpace
 
         Dim storage As Object
         storage = file.OpenWrite()
