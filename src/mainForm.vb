@@ -98,7 +98,7 @@ Public Class mainForm
                 Exit Sub
             End Try
 
-            progressRateL.Text = CType(0, String) + "%"
+            progressRateL.Text = "0%"
             ProgressBar1.Value = 0
             descriptionText.Text = ""
         End If
@@ -202,7 +202,7 @@ Public Class mainForm
                 enableForm()
                 Exit Sub
             End If
-            progressRateL.Text = CType(100, String) + "%"
+            progressRateL.Text = "100%"
             Try
                 ProgressBar1.Value = 300
             Catch ex As Exception
@@ -470,7 +470,7 @@ Public Class mainForm
                         End If
                         ProgressBar1.Value = diskFreeSpace  ' 300M
                         getPercentage = (diskFreeSpace / 300) * 100
-                        progressRateL.Text = CType(getPercentage, String) + "%"
+                        progressRateL.Text = getPercentage & "%"
 
 
                         Application.DoEvents()
