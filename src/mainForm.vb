@@ -71,12 +71,12 @@ Public Class mainForm
             'specify url of resource the evaluated item contains
             Dim response As System.Net.HttpWebResponse
             'url of the index file
-            Dim receiveStream As Object
+            Dim indexUrl As String
             Try
-                receiveStream = header + "index.txt"
+                indexUrl = header + "index.txt"
 
                 ' Create a request for the URL.   
-                request = System.Net.WebRequest.Create(receiveStream)
+                request = System.Net.WebRequest.Create(indexUrl)
 
                 '   get http response
                 response = request.GetResponse()
@@ -86,13 +86,13 @@ Public Class mainForm
                 Exit Sub
             End Try
             'drive info
-            Dim driveKB As Object
+            Dim freeSpace As Long
 
             ' see the main drive info
             Dim drive As System.IO.DriveInfo
             Try
                 drive = My.Computer.FileSystem.GetDriveInfo(driveCombo.SelectedItem)
-                driveKB = (drive.AvailableFreeSpace)
+                freeSpace = drive.AvailableFreeSpace
             Catch ex As Exception
                 MsgBox("Check USB drive.")
                 Exit Sub
@@ -106,8 +106,7 @@ Public Class mainForm
         Dim selectedDrive As String
         selectedDrive = driveCombo.SelectedItem
         usbDrive = selectedDrive.Substring(0, 3)
-        Dim driveLabels As String
-        driveLabels = usbDrive
+        Dim ldlinuxFile As String
 
         Try
             Directory.Delete(usbDrive + "LiveOS", True)
@@ -118,15 +117,12 @@ Public Class mainForm
         Catch
         End Try
 
-        ' 3. assemble file name ' other word 'file name'
-        driveLabels = usbDrive + "ldlinux.sys"
-        ' 4. change attribute
-        '----------------------------------
+        ldlinuxFile = usbDrive + "ldlinux.sys"
 
         Try
             ' "ldlinux.sys is occupied by another process. close another process and try again.."
-            File.SetAttributes(driveLabels, FileAttributes.Archive) ' file extention status - key property!
-            File.Delete(driveLabels)
+            File.SetAttributes(ldlinuxFile, FileAttributes.Archive) ' file extention status - key property!
+            File.Delete(ldlinuxFile)
         Catch
         End Try
 
