@@ -397,11 +397,7 @@ Public Class mainForm
         fileList.Add("GPL")
 
         ' check driveCapacity 
-        ' added code from the downloadFile()--------------
-
-
         Dim diskFreeSpace As Integer
-        diskFreeSpace = 0
         diskFreeSpace = driveLabel.TotalFreeSpace / 1024 / 1024
         If diskFreeSpace < 300 Then
             MsgBox("Minimum disk space is 300MB or over.")
@@ -409,20 +405,14 @@ Public Class mainForm
             Exit Sub
         End If
 
-        ' added code for the progress---------1
         ProgressBar1.Maximum = 300
-        diskFreeSpace = 0
 
-        ' added code for the progress---------2
-        Dim totalFreeSpace As Long
-        totalFreeSpace = 0
-        totalFreeSpace = driveLabel.TotalSize - driveLabel.TotalFreeSpace
+        Dim usedSpace As Long
+        usedSpace = driveLabel.TotalSize - driveLabel.TotalFreeSpace
 
         Dim o As Integer
-        Dim getPercentage As Integer
-        Dim length As Integer
+        Dim percentage As Integer
         Dim storage As Object
-        Dim bytesToRead As Integer
 
         Dim request As System.Net.HttpWebRequest
         Dim receiveStream As System.IO.Stream
@@ -443,8 +433,6 @@ Public Class mainForm
                 br = New IO.BinaryReader(receiveStream)
                 file = New IO.FileInfo(fileLocal)
                 If file.Exists Then file.Delete()
-                length = 0
-                bytesToRead = 0
 
                 storage = file.OpenWrite()
 
@@ -458,15 +446,15 @@ Public Class mainForm
 
 
                         ' Write progress
-                        diskFreeSpace = driveLabel.TotalSize - driveLabel.TotalFreeSpace - totalFreeSpace
+                        diskFreeSpace = driveLabel.TotalSize - driveLabel.TotalFreeSpace - usedSpace
                         diskFreeSpace = diskFreeSpace / 1024 / 1024
                         ProgressBar1.Increment(30)
                         If diskFreeSpace < 0 Then
                             diskFreeSpace = 0
                         End If
                         ProgressBar1.Value = diskFreeSpace  ' 300M
-                        getPercentage = (diskFreeSpace / 300) * 100
-                        progressRateL.Text = getPercentage & "%"
+                        percentage = (diskFreeSpace / 300) * 100
+                        progressRateL.Text = percentage & "%"
 
 
                         Application.DoEvents()
