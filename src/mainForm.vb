@@ -510,7 +510,7 @@ Public Class mainForm
             End Try
         Next
         Try
-            Dim curDir As Object
+            Dim curDir As String
             curDir = My.Application.Info.DirectoryPath
 
 
@@ -578,31 +578,30 @@ Public Class mainForm
             File.Move(usbDrive + "syslinux\syslinux.cfg",  _
                       usbDrive + "syslinux\syslinux.cfg.old")
             Threading.Thread.Sleep(100)
-            Dim newFileInfo As New IO.FileInfo(usbDrive + "syslinux\syslinux.cfg")
             Dim sw As New System.IO.StreamWriter(usbDrive + "syslinux\syslinux.cfg")
             Dim sr As IO.StreamReader = New IO.StreamReader(usbDrive + "syslinux\syslinux.cfg.old")
-            Dim s1 As String
+            Dim line As String
             ' enable the commentLine jump
-            s1 = sr.ReadLine
-            Do While s1 IsNot Nothing
+            line = sr.ReadLine
+            Do While line IsNot Nothing
                 Try
                     ' define Initialize value ---before while statement, but make error.
-                    If s1.IndexOf("rhgb") <> -1 Then
+                    If line.IndexOf("rhgb") <> -1 Then
                         'write file.
-                        Dim first As Object
-                        first = s1.Substring(0, s1.IndexOf("root=UUID"))
-                        s1 = s1.Substring(s1.IndexOf("rootfstype="))
-                        Dim last As Object
-                        last = s1.Substring(0, s1.IndexOf("overlay=UUID"))
-                        s1 = first & "root=LABEL=" & Trim(driveLabel.VolumeLabel) & _
+                        Dim first As String
+                        first = line.Substring(0, line.IndexOf("root=UUID"))
+                        line = line.Substring(line.IndexOf("rootfstype="))
+                        Dim last As String
+                        last = line.Substring(0, line.IndexOf("overlay=UUID"))
+                        line = first & "root=LABEL=" & Trim(driveLabel.VolumeLabel) & _
                              " " & last & "overlay=LABEL=" & Trim(driveLabel.VolumeLabel) & " rhgb"
                     End If
                 Catch ex As Exception
                 End Try
                 ' line include ' symbol line
 
-                sw.WriteLine(s1)
-                s1 = sr.ReadLine
+                sw.WriteLine(line)
+                line = sr.ReadLine
             Loop
             sw.Flush()
             sr.Close()
@@ -624,21 +623,16 @@ Public Class mainForm
         End Try
     End Sub
     Private Sub execSyslinux()
-        Dim info As Process
         Try
             usbDrive = usbDrive.ToLower()
             ' syslinux can't execute by contextual order.
-            Dim curDir As Object
+            Dim curDir As String
             curDir = My.Application.Info.DirectoryPath
-            Dim operationCompleted As Integer
-            operationCompleted = Shell("""" & curDir & "/Tools/syslinux.exe"" -maf -d " & usbDrive & "syslinux " & usbDrive.Substring(0, 2), vbMinimizedFocus, True)
+            Shell("""" & curDir & "/Tools/syslinux.exe"" -maf -d " & usbDrive & "syslinux " & usbDrive.Substring(0, 2), vbMinimizedFocus, True)
             Thread.Sleep(1000)
         Catch ex As Exception
             MsgBox("REVIVE can't be inititalized. Please, try again.")
             stopWatch = "syslinux"
-        Finally
-            'write a log
-            info = Nothing
         End Try
     End Sub
     Public Sub ftpClientSampl()
