@@ -142,7 +142,7 @@ Public Class mainForm
         selectedDrive = selectedDrive.Substring(0, 2)
 
         ' set REVIVE format
-        Dim reviveName As Object
+        Dim reviveName As String
         reviveName = reviveCombo.SelectedItem
         driveLabel = My.Computer.FileSystem.GetDriveInfo(selectedDrive)
 
@@ -286,7 +286,6 @@ Public Class mainForm
                     driveInfo += "Drive : " + drive.VolumeLabel + vbCrLf
 
                     Dim usbSizeInt As Integer
-                    usbSizeInt = 0
                     usbSizeInt = drive.TotalSize / 1024 / 1024
                     usbName += " : " & usbSizeInt
                     driveCombo.Items.Add(drive.Name & " (" & usbSizeInt & "M)")
